@@ -73,6 +73,27 @@ namespace CDOCLib {
 		[return: MarshalAs(UnmanagedType.BStr)]
 		string downloadHTTPFile([In] [MarshalAs(UnmanagedType.BStr)] string sourceUrl, [In] [MarshalAs(UnmanagedType.BStr)] string targetPath);
 	}
+	[CoClass(typeof(CertQueryClass))]
+	[Guid("EE249E0C-CF99-4971-87D7-D8E50561F652")]
+	[ComImport]
+	public interface CertQuery : ICertQuery {
+	}
+	[TypeLibType(4096)]
+	[Guid("43CE6D11-78F0-4AF0-ACDA-4E7C9FF1B8F0")]
+	[InterfaceType(2)]
+	[ComImport]
+	public interface _ILDAPQueryEvents {
+	}
+	[ComEventInterface(typeof(_ILDAPQueryEvents), typeof(_ILDAPQueryEvents_EventProvider))]
+	[TypeLibType(16)]
+	[ComVisible(false)]
+	public interface _ILDAPQueryEvents_Event {
+	}
+	[CoClass(typeof(LDAPQueryClass))]
+	[Guid("B40D907D-B2DF-4055-9426-AE1536A97851")]
+	[ComImport]
+	public interface LDAPQuery : ILDAPQuery, _ILDAPQueryEvents_Event {
+	}
 	[TypeLibType(TypeLibTypeFlags.FHidden)]
 	[ClassInterface(ClassInterfaceType.None)]
 	public sealed class _ILDAPQueryEvents_SinkHelper : _ILDAPQueryEvents {
@@ -98,6 +119,17 @@ namespace CDOCLib {
 		public void Dispose() {
 			this.Finalize();
 			GC.SuppressFinalize(this);
+		}
+		public void Finalize() {
+			try {
+				if (this.m_ConnectionPoint != null) {
+					foreach (_ILDAPQueryEvents_SinkHelper sinkHelper in this.m_aEventSinkHelpers) {
+						this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
+					}
+					Marshal.ReleaseComObject(this.m_ConnectionPoint);
+				}
+			} catch (Exception) {
+			}
 		}
 	}
 	[TypeLibType(2)]

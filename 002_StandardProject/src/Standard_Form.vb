@@ -57,7 +57,7 @@ Friend Class Standard_Form
 		' From here on, a failing step is skipped and execution continues with the next line. A
 		' missing attribute leaves its box unchanged rather than stopping the load.
 		On Error Resume Next
-		Dim objParty As ActiveDs.IADs
+		Dim objParty As Object
 		objParty = GetObject(CStr(sItemDN))
 		If objParty.cn = "" Then
 			MsgBox("Object has been Moved, Renamed, Or Deleted", MsgBoxStyle.Exclamation + MsgBoxStyle.MsgBoxSetForeground, "FAILED TO BIND")
@@ -74,16 +74,16 @@ Friend Class Standard_Form
 		Dim dtmDate As Object = lastLogonTimestamp.HighPart * (2 ^ 32) + lastLogonTimestamp.LowPart
 		dtmDate = dtmDate / 600000000
 		dtmDate = dtmDate / 1440
-		dtmDate = dtmDate + #1/1/1601#
+		dtmDate = DateAdd(DateInterval.Day, dtmDate, #1/1/1601#)
       Call lastLogonTimestamp.dispose()
-		If dtmDate = "" Then
+		If CStr(dtmDate) = "" Then
 			dtmDate = "Never"
 		ElseIf dtmDate = "01/01/1601" Then 
 			dtmDate = "Unknown"
 		End If
 		Me.text_lastLogonTimestamp.Text = dtmDate
 		dtmDate = objParty.PasswordLastChanged
-		If dtmDate = "" Then
+		If CStr(dtmDate) = "" Then
 			dtmDate = "Never"
 		ElseIf dtmDate = "01/01/1601" Then 
 			dtmDate = "Unknown"
