@@ -122,11 +122,10 @@ Public Class AdsObject
     End Function
 
     ' The password's last change, in local time, from pwdLastSet (IADsUser.PasswordLastChanged).
-    Public ReadOnly Property PasswordLastChanged As Date
+    Public ReadOnly Property PasswordLastChanged As Object
         Get
-            Dim ticks As Long = CLng(Values("pwdLastSet")(0))
-            If ticks = 0 Then Throw New COMException("The directory property cannot be found in the cache.", E_ADS_PROPERTY_NOT_FOUND)
-            Return Date.FromFileTime(ticks)
+            If Not cache.ContainsKey("pwdLastSet") Then Return Nothing
+            Return Date.FromFileTime(CLng(cache("pwdLastSet")(0)))
         End Get
     End Property
 
@@ -158,8 +157,9 @@ Public Class AdsObject
         End Try
     End Sub
 
+    ' A property read of an attribute with no value gives an empty value; Get and GetEx raise.
     Public Overrides Function TryGetMember(ByVal binder As GetMemberBinder, ByRef result As Object) As Boolean
-        result = [Get](binder.Name)
+        result = If(cache.ContainsKey(binder.Name) AndAlso cache(binder.Name).Count > 0, [Get](binder.Name), Nothing)
         Return True
     End Function
 
