@@ -96,12 +96,13 @@ Public Class AdsObject
         End Select
     End Function
 
+    Private Function HasValue(ByVal name As String) As Boolean
+        Return cache.ContainsKey(name) AndAlso cache(name).Count > 0
+    End Function
+
     Private Function Values(ByVal name As String) As List(Of String)
-        Dim result As List(Of String) = Nothing
-        If Not cache.TryGetValue(name, result) OrElse result.Count = 0 Then
-            Throw New COMException("The directory property cannot be found in the cache.", E_ADS_PROPERTY_NOT_FOUND)
-        End If
-        Return result
+        If Not HasValue(name) Then Throw New COMException("The directory property cannot be found in the cache.", E_ADS_PROPERTY_NOT_FOUND)
+        Return cache(name)
     End Function
 
     Private Function Convert(ByVal name As String, ByVal value As String) As Object
@@ -124,7 +125,7 @@ Public Class AdsObject
     ' The password's last change, in local time, from pwdLastSet (IADsUser.PasswordLastChanged).
     Public ReadOnly Property PasswordLastChanged As Object
         Get
-            If Not cache.ContainsKey("pwdLastSet") Then Return Nothing
+            If Not HasValue("pwdLastSet") Then Return Nothing
             Return Date.FromFileTime(CLng(cache("pwdLastSet")(0)))
         End Get
     End Property
@@ -159,7 +160,7 @@ Public Class AdsObject
 
     ' A property read of an attribute with no value gives an empty value; Get and GetEx raise.
     Public Overrides Function TryGetMember(ByVal binder As GetMemberBinder, ByRef result As Object) As Boolean
-        result = If(cache.ContainsKey(binder.Name) AndAlso cache(binder.Name).Count > 0, [Get](binder.Name), Nothing)
+        result = If(HasValue(binder.Name), [Get](binder.Name), Nothing)
         Return True
     End Function
 

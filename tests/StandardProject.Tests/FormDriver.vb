@@ -8,6 +8,7 @@ Public Module FormDriver
     Private steps As New Queue(Of String)
     Private started As Date = Now
     Private bulkDone As Threading.Thread
+    Private clickPending As Boolean
 
     Public Sub Main(ByVal args As String())
         For Each s As String In Environment.GetEnvironmentVariable("FORM_SCRIPT").Split(";"c)
@@ -53,7 +54,7 @@ Public Module FormDriver
             Print("TIMEOUT")
             Environment.Exit(2)
         End If
-        If form Is Nothing OrElse Not form.Visible OrElse steps.Count = 0 Then Return
+        If form Is Nothing OrElse Not form.Visible OrElse steps.Count = 0 OrElse clickPending Then Return
         Dim [step] As String = steps.Peek()
         Dim argument As String = [step].Substring([step].IndexOf(":"c) + 1)
         Select Case [step].Split(":"c)(0)
@@ -78,8 +79,13 @@ Public Module FormDriver
             Case "tab"
                 Find(form, "tab_main").SelectedTab = Find(form, argument)
             Case "click"
+                ' Posted, so that a message box the click opens does not hold up this timer.
                 Dim button As Button = Find(form, argument)
-                form.BeginInvoke(New MethodInvoker(AddressOf button.PerformClick))
+                clickPending = True
+                form.BeginInvoke(New MethodInvoker(Sub()
+                                                       clickPending = False
+                                                       button.PerformClick()
+                                                   End Sub))
             Case "select"
                 Dim tree As TreeView = Find(form, "AdTreeView1")
                 tree.SelectedNode = AllNodes(tree.Nodes).First(Function(n) n.DistinguishedName = argument)
