@@ -49,7 +49,7 @@ Namespace Cjwdev.ActiveDirectory
         End Property
 
         Public Sub LoadDirectoryObjectsAsync(ByVal path As String)
-            Dim handle As IntPtr = Me.Handle
+            If Not IsHandleCreated Then CreateHandle() ' BeginInvoke from the worker needs it.
             Dim worker As New Threading.Thread(Sub()
                                                     Dim dn As String = Nothing
                                                     Dim connection As LdapConnection = AdsObject.Connect(path, dn)
@@ -71,7 +71,6 @@ Namespace Cjwdev.ActiveDirectory
             node.Text = entry.DN.Split(","c)(0).Substring(entry.DN.IndexOf("="c) + 1)
             node.ImageKey = ImageKeys(node.AdObjectType)
             node.SelectedImageKey = node.ImageKey
-            If node.AdObjectType = AdObjectTypes.Group AndAlso Not ExpandGroups Then Return node
             Dim children As LdapSearchResults = connection.Search(entry.DN, LdapConnection.SCOPE_ONE, "(objectClass=*)", {"objectClass"}, False)
             While children.hasMore()
                 node.Nodes.Add(LoadNode(connection, children.next()))

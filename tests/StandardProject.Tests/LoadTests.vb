@@ -35,16 +35,12 @@ Public Class LoadTests
     End Sub
 
     <Fact>
-    Public Sub RefusesATypeOtherThanUser()
+    Public Sub ClosesOnATypeOtherThanUserAndOnAnObjectThatCannotBeBound()
         Dim output As String() = RunForm("""" & UserPath("Test User") & """ group", "show")
-        Assert.Equal("MSGBOX:StandardProject:INVALID OR EMPTY TYPE: group", output(0))
+        Assert.Equal({"MSGBOX:StandardProject:INVALID OR EMPTY TYPE: group"}, output.Take(1))
         Assert.DoesNotContain("TIMEOUT", output)
-    End Sub
-
-    <Fact>
-    Public Sub ClosesWhenTheObjectCannotBeBound()
-        Dim output As String() = RunForm("""" & UserPath("Nobody") & """ user", "show")
-        Assert.Equal("MSGBOX:FAILED TO BIND:Object has been Moved, Renamed, Or Deleted", output(0))
+        output = RunForm("""" & UserPath("Nobody") & """ user", "show")
+        Assert.Equal({"MSGBOX:FAILED TO BIND:Object has been Moved, Renamed, Or Deleted"}, output.Take(1))
         Assert.DoesNotContain("TIMEOUT", output)
     End Sub
 
