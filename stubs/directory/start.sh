@@ -1,7 +1,9 @@
 #!/usr/bin/env bash
 # Stand-in directory server: starts a fresh slapd on 127.0.0.1 that plays Active Directory
 # (DC=corp,DC=example, from corp.ldif) and the ID-card certificate directory (c=EE). The
-# certificates are made here with openssl by a test CA. Usage: start.sh [port] (default 3890).
+# certificates are made here with openssl by a test CA. Usage: start.sh [port] [serverless]
+# (default port 3890). With "serverless" it also answers LDAP://DC=corp,DC=example as Mono reads
+# that path, the DN as a host name on port 389: a line in /etc/hosts and a listener on port 389.
 set -euo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
 port=${1:-3890}
@@ -33,7 +35,16 @@ MAASIKAS MARI 48907050212
 CODES
 slapadd -q -f "$state/slapd.conf" -b "c=EE" -l ee.ldif
 
-slapd -f "$state/slapd.conf" -h "ldap://127.0.0.1:$port/"
+if [ "${2:-}" = serverless ]; then
+	grep -qi '[[:space:]]dc=corp,dc=example\([[:space:]]\|$\)' /etc/hosts 2>/dev/null ||
+		echo "127.0.0.1 dc=corp,dc=example" 2>/dev/null >> /etc/hosts ||
+		echo "/etc/hosts cannot be written: the name dc=corp,dc=example is left out" >&2
+	slapd -f "$state/slapd.conf" -h "ldap://127.0.0.1:$port/ ldap://127.0.0.1:389/" ||
+		{ echo "port 389 is taken or not open to this user: the directory listens on port $port only" >&2
+		slapd -f "$state/slapd.conf" -h "ldap://127.0.0.1:$port/"; }
+else
+	slapd -f "$state/slapd.conf" -h "ldap://127.0.0.1:$port/"
+fi
 for _ in $(seq 50); do
 	ldapsearch -x -H "ldap://127.0.0.1:$port" -b "" -s base >/dev/null 2>&1 && exit 0
 	sleep 0.2

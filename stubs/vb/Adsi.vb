@@ -5,6 +5,7 @@
 ' it is set: serverless paths such as LDAP://rootDSE need it.
 Imports System.Dynamic
 Imports System.Runtime.InteropServices
+Imports System.Text.RegularExpressions
 Imports Novell.Directory.Ldap
 
 Namespace ActiveDs
@@ -65,8 +66,10 @@ Public Class AdsObject
     Friend Shared Function Connect(ByVal path As String, ByRef dn As String) As LdapConnection
         Dim rest As String = path.Substring("LDAP://".Length)
         Dim server As String = Environment.GetEnvironmentVariable("ADSI_SERVER")
+        ' The part before the first slash names the server unless it is part of the DN. Mono's
+        ' search results name the DN of a serverless path as their server (ldap://dc=x/cn=y,...).
         Dim slash As Integer = rest.IndexOf("/"c)
-        If slash >= 0 AndAlso Not rest.Substring(0, slash).Contains("=") Then
+        If slash >= 0 AndAlso (Not rest.Substring(0, slash).Contains("=") OrElse Regex.IsMatch(rest.Substring(slash + 1), "^[A-Za-z][\w-]*=")) Then
             If String.IsNullOrEmpty(server) Then server = rest.Substring(0, slash)
             rest = rest.Substring(slash + 1)
         End If
