@@ -117,10 +117,13 @@ namespace CDOCLib {
 			this.m_ConnectionPointContainer = (System.Runtime.InteropServices.ComTypes.IConnectionPointContainer)pContainer;
 		}
 		public void Dispose() {
-			this.Finalize();
+			this.Release();
 			GC.SuppressFinalize(this);
 		}
-		public void Finalize() {
+		~_ILDAPQueryEvents_EventProvider() {
+			this.Release();
+		}
+		private void Release() {
 			try {
 				if (this.m_ConnectionPoint != null) {
 					foreach (_ILDAPQueryEvents_SinkHelper sinkHelper in this.m_aEventSinkHelpers) {
