@@ -551,7 +551,12 @@ Friend Class Standard_Form
       For Each result_adUser In results_adUser
          iUsersNuber = iUsersNuber + 1
          RefreshCounters()
-         Get_Cert_From_SK_Put_Cert_to_AD(result_adUser.Path)
+         ' A directory error for one user, such as an unset employeeNumber or a refused write,
+         ' skips that user instead of ending the program.
+         Try
+            Get_Cert_From_SK_Put_Cert_to_AD(result_adUser.Path)
+         Catch ex As Runtime.InteropServices.COMException
+         End Try
       Next result_adUser
       ShowProgressBarBlock()
 

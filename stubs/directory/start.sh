@@ -32,6 +32,7 @@ while read -r surname given code; do
 done <<'CODES'
 USER TEST 47101010033
 MAASIKAS MARI 48907050212
+USER LOCKED 39001010004
 CODES
 slapadd -q -f "$state/slapd.conf" -b "c=EE" -l ee.ldif
 

@@ -161,9 +161,9 @@ Public Class AdsObject
         End Try
     End Sub
 
-    ' A property read of an attribute with no value gives an empty value; Get and GetEx raise.
+    ' A property read of an attribute with no value raises, as Get does.
     Public Overrides Function TryGetMember(ByVal binder As GetMemberBinder, ByRef result As Object) As Boolean
-        result = If(HasValue(binder.Name), [Get](binder.Name), Nothing)
+        result = [Get](binder.Name)
         Return True
     End Function
 

@@ -27,13 +27,14 @@ Public Class CertificateTests
     Public Sub GetAllCertificatesMapsEveryUserWithACertificate()
         Dim output As String() = RunForm("""" & UserPath("Test User") & """ user", "wait:tree;bulk:LDAP://" & Server & "/DC=corp,DC=example;wait:bulk;show;click:button_cancel")
         Assert.Equal("6", Value(output, "Label_users_found_number"))
-        Assert.Equal("3", Value(output, "Label_personal_codes_number"))
+        Assert.Equal("4", Value(output, "Label_personal_codes_number"))
         Assert.Equal("2", Value(output, "Label_Certificates_Added_Number"))
         Assert.Equal({TestUserMapping}, Stored("Test User", "altSecurityIdentities"))
         Assert.Single(Stored("Mari Maasikas", "altSecurityIdentities"))
         Assert.Equal({"X509:<I>C=EE,CN=Kept<S>CN=Jaan Tamm"}, Stored("Jaan Tamm", "altSecurityIdentities"))
         Assert.Equal({"X509:<I>C=EE,CN=Kept<S>CN=Short Code"}, Stored("Short Code", "altSecurityIdentities"))
         Assert.Equal({"X509:<I>C=EE,CN=Kept<S>CN=No Code"}, Stored("No Code", "altSecurityIdentities"))
+        Assert.Empty(Stored("Locked User", "altSecurityIdentities", ReadOnlyOu))
     End Sub
 
     <Fact>

@@ -8,6 +8,7 @@ Imports System.IO
 Public Module Harness
     Public ReadOnly Server As String = If(Environment.GetEnvironmentVariable("ADSI_SERVER"), "127.0.0.1:3890")
     Public Const Testing As String = "OU=Testing,OU=Company,OU=Users,OU=Org,DC=corp,DC=example"
+    Public Const ReadOnlyOu As String = "OU=ReadOnly,OU=Company,OU=Users,OU=Org,DC=corp,DC=example"
 
     Public Function UserPath(ByVal cn As String, Optional ByVal ou As String = Testing) As String
         Return "LDAP://" & Server & "/CN=" & cn & "," & ou

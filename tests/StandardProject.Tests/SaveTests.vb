@@ -22,10 +22,9 @@ Public Class SaveTests
 
     <Fact>
     Public Sub ApplyReportsAccessDenied()
-        Const readOnlyOu As String = "OU=ReadOnly,OU=Company,OU=Users,OU=Org,DC=corp,DC=example"
-        Dim output As String() = RunForm("""" & UserPath("Locked User", readOnlyOu) & """ user", "keys:5;click:button_apply;show;click:button_cancel")
+        Dim output As String() = RunForm("""" & UserPath("Locked User", ReadOnlyOu) & """ user", "keys:<5;click:button_apply;show;click:button_cancel")
         Assert.Contains("MSGBOX:ACCESS DENIED:Unable to Save Changes", output)
-        Assert.Equal({"1234"}, Stored("Locked User", "employeeNumber", readOnlyOu))
+        Assert.Equal({"39001010004"}, Stored("Locked User", "employeeNumber", ReadOnlyOu))
     End Sub
 
     <Fact>
