@@ -165,9 +165,12 @@ Friend Class Standard_Form
          objParty.SetInfo()
       Next i
       objParty.SetInfo()
-      ' Only the access-denied code is reported. Any other failure during saving goes unmentioned.
+      ' Access denied has its own message; any other failure during saving is reported with its
+      ' description.
       If Err.Number = -2147024891 Then
          MsgBox("Unable to Save Changes", MsgBoxStyle.Exclamation + MsgBoxStyle.MsgBoxSetForeground, "ACCESS DENIED")
+      ElseIf Err.Number <> 0 Then
+         MsgBox("Unable to Save Changes: " & Err.Description, MsgBoxStyle.Exclamation + MsgBoxStyle.MsgBoxSetForeground, "FAILED TO SAVE")
       End If
 
    End Sub 

@@ -21,10 +21,14 @@ Public Class SaveTests
     End Sub
 
     <Fact>
-    Public Sub ApplyReportsAccessDenied()
+    Public Sub ApplyReportsAccessDeniedAndOtherFailures()
         Dim output As String() = RunForm("""" & UserPath("Locked User", ReadOnlyOu) & """ user", "keys:<5;click:button_apply;show;click:button_cancel")
         Assert.Contains("MSGBOX:ACCESS DENIED:Unable to Save Changes", output)
         Assert.Equal({"39001010004"}, Stored("Locked User", "employeeNumber", ReadOnlyOu))
+        ' The directory refuses employeeNumber on an object that is not a user.
+        output = RunForm("""" & UserPath("Plain Person") & """ user", "keys:5;click:button_apply;show;click:button_cancel")
+        Assert.Contains(output, Function(l) l.StartsWith("MSGBOX:FAILED TO SAVE:Unable to Save Changes: "))
+        Assert.Empty(Stored("Plain Person", "employeeNumber"))
     End Sub
 
     <Fact>
