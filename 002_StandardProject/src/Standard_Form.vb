@@ -604,7 +604,9 @@ Friend Class Standard_Form
 		Dim F_separator As String
 		Dim i As Integer
 		Dim sItemSplit() As String
-
+		' Not the form's fields, which the single-user lookup may be using at the same time.
+		Dim certLocation As String
+		Dim certString As String
 
 		Dim retVal As Integer
 
