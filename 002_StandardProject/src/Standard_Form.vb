@@ -70,8 +70,9 @@ Friend Class Standard_Form
 		Dim lastLogonTimestamp As Object = objParty.lastLogonTimestamp
 		' lastLogonTimestamp counts 100 ns ticks since 1 Jan 1601. Dividing by 600000000 gives
 		' minutes, and dividing again by 1440 gives days. For example, 864000000000 ticks is 1440
-		' minutes, which is 1 day, so the result is 2 Jan 1601.
-		Dim dtmDate As Object = lastLogonTimestamp.HighPart * (2 ^ 32) + lastLogonTimestamp.LowPart
+		' minutes, which is 1 day, so the result is 2 Jan 1601. LowPart is signed; the mask reads it
+		' as the unsigned low 32 bits.
+		Dim dtmDate As Object = lastLogonTimestamp.HighPart * (2 ^ 32) + (lastLogonTimestamp.LowPart And &HFFFFFFFFL)
 		dtmDate = dtmDate / 600000000
 		dtmDate = dtmDate / 1440
 		dtmDate = DateAdd(DateInterval.Day, dtmDate, #1/1/1601#)
