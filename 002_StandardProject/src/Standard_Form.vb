@@ -562,6 +562,9 @@ Friend Class Standard_Form
          Catch ex As Runtime.InteropServices.COMException
          End Try
       Next result_adUser
+      results_adUser.Dispose()
+      search_adUser.Dispose()
+      entry_adUser.Dispose()
       ShowProgressBarBlock()
 
    End Sub
