@@ -6,8 +6,8 @@
 # Without a display it runs under xvfb-run.
 set -euo pipefail
 cd "$(dirname "$0")"
-[ -f stubs/cdoc/bin/libole32.so ] && [ -f 002_StandardProject/src/bin/Debug/net48/StandardProject.exe ] || ./build.sh
+[ -f stubs/cdoc/bin/libole32.so ] && [ -f StandardProject/bin/Debug/net48/StandardProject.exe ] || ./build.sh
 . ./settings.sh
 ldapsearch -x -H "ldap://127.0.0.1:$port" -b "" -s base >/dev/null 2>&1 || stubs/directory/start.sh "$port" serverless
-run=(mono 002_StandardProject/src/bin/Debug/net48/StandardProject.exe "$@")
+run=(mono StandardProject/bin/Debug/net48/StandardProject.exe "$@")
 if [ -z "${DISPLAY:-}" ]; then exec xvfb-run -a "${run[@]}"; else exec "${run[@]}"; fi
