@@ -2,7 +2,7 @@ namespace CDOCLib {
 	using System;
 	using System.Runtime.CompilerServices;
 	using System.Runtime.InteropServices;
-	[TypeLibType(4160)]
+	[TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FDispatchable)]
 	[Guid("EE249E0C-CF99-4971-87D7-D8E50561F652")]
 	[ComImport]
 	public interface ICertQuery {
@@ -48,7 +48,7 @@ namespace CDOCLib {
 		[MethodImpl (MethodImplOptions.InternalCall)]
 		int DecodeAndSave([MarshalAs(UnmanagedType.BStr)] string cert_path, [MarshalAs(UnmanagedType.BStr)] string saveto);
 	}
-	[TypeLibType(4160)]
+	[TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FDispatchable)]
 	[Guid("B40D907D-B2DF-4055-9426-AE1536A97851")]
 	[ComImport]
 	public interface ILDAPQuery {
@@ -78,14 +78,14 @@ namespace CDOCLib {
 	[ComImport]
 	public interface CertQuery : ICertQuery {
 	}
-	[TypeLibType(4096)]
+	[TypeLibType(TypeLibTypeFlags.FDispatchable)]
 	[Guid("43CE6D11-78F0-4AF0-ACDA-4E7C9FF1B8F0")]
-	[InterfaceType(2)]
+	[InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
 	[ComImport]
 	public interface _ILDAPQueryEvents {
 	}
 	[ComEventInterface(typeof(_ILDAPQueryEvents), typeof(_ILDAPQueryEvents_EventProvider))]
-	[TypeLibType(16)]
+	[TypeLibType(TypeLibTypeFlags.FHidden)]
 	[ComVisible(false)]
 	public interface _ILDAPQueryEvents_Event {
 	}
@@ -108,7 +108,7 @@ namespace CDOCLib {
 		private System.Runtime.InteropServices.ComTypes.IConnectionPoint m_ConnectionPoint;
 		private void Init() {
 			System.Runtime.InteropServices.ComTypes.IConnectionPoint connectionPoint = null;
-			Guid eventsInterfaceId = new Guid(new byte[] { 17, 109, 206, 67, 240, 120, 240, 74, 172, 218, 78, 124, 159, 241, 184, 240 });
+			Guid eventsInterfaceId = typeof(_ILDAPQueryEvents).GUID;
 			this.m_ConnectionPointContainer.FindConnectionPoint(ref eventsInterfaceId, out connectionPoint);
 			this.m_ConnectionPoint = connectionPoint;
 			this.m_aEventSinkHelpers = new System.Collections.ArrayList();
@@ -135,7 +135,7 @@ namespace CDOCLib {
 			}
 		}
 	}
-	[TypeLibType(2)]
+	[TypeLibType(TypeLibTypeFlags.FCanCreate)]
 	[Guid("B013C8BD-67D0-4CE3-A9C0-6A5274F1AE63")]
 	[ClassInterface(ClassInterfaceType.None)]
 	[ComImport]
@@ -182,7 +182,7 @@ namespace CDOCLib {
 		[MethodImpl (MethodImplOptions.InternalCall)]
 		public virtual extern int DecodeAndSave([MarshalAs(UnmanagedType.BStr)] string cert_path, [MarshalAs(UnmanagedType.BStr)] string saveto);
 	}
-	[TypeLibType(2)]
+	[TypeLibType(TypeLibTypeFlags.FCanCreate)]
 	[Guid("65905644-7438-49F1-A0E5-46251BAA8393")]
 	[ClassInterface(ClassInterfaceType.None)]
 	[ComSourceInterfaces("CDOCLib._ILDAPQueryEvents\0\0")]
