@@ -14,7 +14,7 @@ Friend Class Standard_Form
    Dim trd As Threading.Thread
    Dim trd1 As Threading.Thread
 	Dim Show_Hide_AllUsers_Labels_Action As String = "Hide"
-	Dim iUsersNuber As Integer = 0
+	Dim iUsersNumber As Integer = 0
 	Dim iPersonalCodesNumber  As Integer = 0
 	Dim iCertsAddedNumber  As Integer = 0
 
@@ -117,9 +117,9 @@ Friend Class Standard_Form
       i_2 = 2
       i_3 = 3
       Dim i As Integer = 0
-		Dim aary_1(0) As Object
-      Dim aary_2(0) As String
-      Dim i_4 As Boolean = False
+		Dim aMapping(0) As Object
+      Dim aMappings(0) As String
+      Dim bFirstWritten As Boolean = False
 
 		On Error Resume Next
 		Dim objParty As Object
@@ -135,31 +135,31 @@ Friend Class Standard_Form
 		Else
 			objParty.employeeNumber = Me.text_employeeNumber(CShort(0)).Text
 		End If
-      ' Copies the list into aary_2, which holds exactly Items.Count entries. With an empty list
+      ' Copies the list into aMappings, which holds exactly Items.Count entries. With an empty list
       ' it keeps its single unused slot and is never read.
       For i = 0 To listBox.Items.Count - 1
-         If Not i_4 Then
-            i_4 = True
-            ReDim Preserve aary_2(0)
-            aary_2(UBound(aary_2)) = listBox.Items(i)
+         If Not bFirstWritten Then
+            bFirstWritten = True
+            ReDim Preserve aMappings(0)
+            aMappings(UBound(aMappings)) = listBox.Items(i)
 
          Else
-            ReDim Preserve aary_2(UBound(aary_2) + 1)
-            aary_2(UBound(aary_2)) = listBox.Items(i)
+            ReDim Preserve aMappings(UBound(aMappings) + 1)
+            aMappings(UBound(aMappings)) = listBox.Items(i)
          End If
       Next
 		' PutEx control codes: 1 clears the attribute, 2 replaces all values, and 3 appends. The
 		' mapping list is rebuilt from scratch: clear, write the first entry with replace, then
 		' append the rest.
 		objParty.PutEx(i_1, "altSecurityIdentities", vbNull)
-      i_4 = False
+      bFirstWritten = False
       For i = 0 To listBox.Items.Count - 1
-         aary_1(0) = aary_2(i)
-         If Not i_4 Then
-            i_4 = True
-			objParty.PutEx(i_2, "altSecurityIdentities", aary_1)
+         aMapping(0) = aMappings(i)
+         If Not bFirstWritten Then
+            bFirstWritten = True
+			objParty.PutEx(i_2, "altSecurityIdentities", aMapping)
          Else
-			objParty.PutEx(i_3, "altSecurityIdentities", aary_1)
+			objParty.PutEx(i_3, "altSecurityIdentities", aMapping)
          End If
          ' Each value is committed on its own. The SetInfo after the loop still runs when the list
          ' is empty, so the clear and the employeeNumber change reach the directory.
@@ -220,22 +220,22 @@ Friend Class Standard_Form
    Public Sub GetCertFile()
 
       Dim fQuery As New CDOCLib.LDAPQuery
-      Dim cert_begin As String
+      Dim cert_filter As String
       Dim searchBase As String
-		Dim scope As Short
+		Dim entry_no As Short
 		Dim cert As System.Security.Cryptography.X509Certificates.X509Certificate
 		Dim issuers, subjects As String 
-		Dim issuers_sep As String
+		Dim name_quote As String
 		Dim subjects_sep As String 
 		Dim separator As String 
-		Dim subjects_name_sep As Integer
-		Dim F_separator As String 
+		Dim name_quote_pos As Integer
+		Dim subjects_head As String 
       Dim i As Integer
       Dim sItemSplit() As String
       ' Wildcards on both sides match any certificate whose serialNumber contains the personal
       ' code.
-      cert_begin = "(&(serialNumber=*" & Me.text_employeeNumber(CShort(0)).Text & "*))"
-		scope = 0
+      cert_filter = "(&(serialNumber=*" & Me.text_employeeNumber(CShort(0)).Text & "*))"
+		entry_no = 0
 		Dim retVal As Integer
 
 		searchBase = "c=EE"
@@ -254,7 +254,7 @@ Friend Class Standard_Form
       ' that file exists is the only success test; retVal is not checked.
       certLocation = Environ("TEMP") & "\" & objParty.cn & ".cer"
 		retVal = fQuery.Connect(serv, port, 20)
-		retVal = fQuery.GetCertificate(cert_begin, searchBase, certLocation, scope)
+		retVal = fQuery.GetCertificate(cert_filter, searchBase, certLocation, entry_no)
       fQuery.Disconnect()
 
       If My.Computer.FileSystem.FileExists(certLocation) Then
@@ -265,16 +265,16 @@ Friend Class Standard_Form
          My.Computer.FileSystem.DeleteFile(certLocation)
          issuers = cert.Issuer
          subjects = cert.Subject
-         issuers_sep = """"
+         name_quote = """"
          separator = ","
          subjects_sep = "|"
 			' The subject's CN value is quoted and contains commas. The two commas after the first
 			' quote are turned into "|" so the split below does not cut the CN. Replace with a
 			' start position returns only the text from that position on, so the part before the
 			' quote is prepended again. The subject must contain a double quote.
-			subjects_name_sep = InStr(subjects, issuers_sep, CompareMethod.Text)
-			F_separator = Microsoft.VisualBasic.Left(subjects, subjects_name_sep - 1)
-			subjects = F_separator & Replace(subjects, separator, subjects_sep, subjects_name_sep, 2, CompareMethod.Text)
+			name_quote_pos = InStr(subjects, name_quote, CompareMethod.Text)
+			subjects_head = Microsoft.VisualBasic.Left(subjects, name_quote_pos - 1)
+			subjects = subjects_head & Replace(subjects, separator, subjects_sep, name_quote_pos, 2, CompareMethod.Text)
          ' Components are reversed, then the protected commas are restored. For example,
          ' CN="A,B,1", O=X, C=EE becomes C=EE,O=X,CN="A,B,1".
          sItemSplit = Split(subjects, separator, -1, CompareMethod.Text)
@@ -367,7 +367,7 @@ Friend Class Standard_Form
    End Sub
 
    Public Sub Load_AD_Structure()
-      iUsersNuber = 0
+      iUsersNumber = 0
       iPersonalCodesNumber = 0
       iCertsAddedNumber = 0
       Show_Hide_AllUsers_Labels_Action = "Hide"
@@ -375,14 +375,14 @@ Friend Class Standard_Form
       RefreshCounters()
 
       Dim rootDSE As ActiveDs.IADs
-      Dim natcForPart As Object
+      Dim rootDomainNamingContext As Object
 
       ' The tree starts at the forest root domain and loads asynchronously. LoadCompleted stops
       ' the marquee.
       rootDSE = GetObject("LDAP://rootDSE")
-      natcForPart = rootDSE.Get("RootDomainNamingContext")
+      rootDomainNamingContext = rootDSE.Get("RootDomainNamingContext")
       ShowProgressBarMarquee()
-      Me.AdTreeView1.LoadDirectoryObjectsAsync("LDAP://" & natcForPart)
+      Me.AdTreeView1.LoadDirectoryObjectsAsync("LDAP://" & rootDomainNamingContext)
       Select Case Functionality
          Case "Pro"
             Button2_Bulk_Cert.Enabled = False
@@ -445,7 +445,7 @@ Friend Class Standard_Form
       If Label_users_found_number.InvokeRequired Then
          Label_users_found_number.BeginInvoke(New MethodInvoker(AddressOf RefreshCounters))
       Else
-         Label_users_found_number.Text = iUsersNuber.ToString
+         Label_users_found_number.Text = iUsersNumber.ToString
       End If
       If Label_personal_codes_number.InvokeRequired Then
          Label_personal_codes_number.BeginInvoke(New MethodInvoker(AddressOf RefreshCounters))
@@ -553,7 +553,7 @@ Friend Class Standard_Form
       Show_Hide_AllUsers_Labels()
 
       For Each result_adUser In results_adUser
-         iUsersNuber = iUsersNuber + 1
+         iUsersNumber = iUsersNumber + 1
          RefreshCounters()
          ' A directory error for one user, such as an unset employeeNumber or a refused write,
          ' skips that user instead of ending the program.
@@ -572,7 +572,7 @@ Friend Class Standard_Form
 
    Public Sub Button2_Bulk_Cert_Click(sender As System.Object, e As System.EventArgs) Handles Button2_Bulk_Cert.Click
 
-      iUsersNuber = 0
+      iUsersNumber = 0
       iPersonalCodesNumber = 0
       iCertsAddedNumber = 0
       RefreshCounters()
@@ -596,16 +596,16 @@ Friend Class Standard_Form
    Public Sub Get_Cert_From_SK_Put_Cert_to_AD(ByVal sDistName As String)
 
       Dim fQuery As New CDOCLib.LDAPQuery
-      Dim cert_begin As String
+      Dim cert_filter As String
       Dim searchBase As String
-		Dim scope As Short
+		Dim entry_no As Short
 		Dim cert As System.Security.Cryptography.X509Certificates.X509Certificate
 		Dim issuers, subjects As String
-		Dim issuers_sep As String
+		Dim name_quote As String
 		Dim subjects_sep As String
 		Dim separator As String
-		Dim subjects_name_sep As Integer
-		Dim F_separator As String
+		Dim name_quote_pos As Integer
+		Dim subjects_head As String
 		Dim i As Integer
 		Dim sItemSplit() As String
 		' Not the form's fields, which the single-user lookup may be using at the same time.
@@ -618,7 +618,7 @@ Friend Class Standard_Form
       Dim port As Short
       serv = "ldap.sk.ee"
       port = 389
-		scope = 0
+		entry_no = 0
       searchBase = "c=EE"
 
       Dim objParty As Object
@@ -631,12 +631,12 @@ Friend Class Standard_Form
       ' counted as users only.
       If Len(objParty.employeenumber) = 11 Then
 
-         cert_begin = "(&(serialNumber=*" & objParty.employeeNumber & "*))"
+         cert_filter = "(&(serialNumber=*" & objParty.employeeNumber & "*))"
          iPersonalCodesNumber = iPersonalCodesNumber + 1
          RefreshCounters()
          certLocation = Environ("TEMP") & "\" & objParty.cn & ".cer"
 			retVal = fQuery.Connect(serv, port, 20)
-			retVal = fQuery.GetCertificate(cert_begin, searchBase, certLocation, scope)
+			retVal = fQuery.GetCertificate(cert_filter, searchBase, certLocation, entry_no)
          fQuery.Disconnect()
          If My.Computer.FileSystem.FileExists(certLocation) Then
 
@@ -644,12 +644,12 @@ Friend Class Standard_Form
             My.Computer.FileSystem.DeleteFile(certLocation)
             issuers = cert.Issuer
             subjects = cert.Subject
-            issuers_sep = """"
+            name_quote = """"
             separator = ","
             subjects_sep = "|"
-			subjects_name_sep = InStr(subjects, issuers_sep, CompareMethod.Text)
-			F_separator = Microsoft.VisualBasic.Left(subjects, subjects_name_sep - 1)
-			subjects = F_separator & Replace(subjects, separator, subjects_sep, subjects_name_sep, 2, CompareMethod.Text)
+			name_quote_pos = InStr(subjects, name_quote, CompareMethod.Text)
+			subjects_head = Microsoft.VisualBasic.Left(subjects, name_quote_pos - 1)
+			subjects = subjects_head & Replace(subjects, separator, subjects_sep, name_quote_pos, 2, CompareMethod.Text)
             sItemSplit = Split(subjects, separator, -1, CompareMethod.Text)
             subjects = ""
 			For i = 1 To sItemSplit.Length
@@ -664,8 +664,8 @@ Friend Class Standard_Form
             Next
             issuers = Microsoft.VisualBasic.Left(issuers, Len(issuers) - 1)
             certString = "X509:<I>" & issuers & "<S>" & subjects
-            Dim Ab(0) As Object
-            Ab(0) = certString
+            Dim aMapping(0) As Object
+            aMapping(0) = certString
 
             Select Case Functionality
                Case "Light"
@@ -673,10 +673,10 @@ Friend Class Standard_Form
                   ' This drops all existing mappings, as the form's warning says.
                   objParty.PutEx(1, "altSecurityIdentities", Nothing)
                   objParty.SetInfo()
-						objParty.PutEx(2, "altSecurityIdentities", Ab)
+						objParty.PutEx(2, "altSecurityIdentities", aMapping)
                Case "Pro"
 						' Pro appends, keeping existing mappings.
-						objParty.PutEx(3, "altSecurityIdentities", Ab)
+						objParty.PutEx(3, "altSecurityIdentities", aMapping)
             End Select
 
             objParty.SetInfo()
