@@ -93,7 +93,7 @@ Friend Class Standard_Form
 		End If
 		Me.text_passwordLastChanged.Text = dtmDate
 
-		Me.text_employeeNumber(CShort(0)).Text = objParty.employeeNumber
+		Me.text_employeeNumber(0).Text = objParty.employeeNumber
 
 		Me.listBox.Items.Clear()
 
@@ -112,10 +112,6 @@ Friend Class Standard_Form
 
 
    Private Sub Data_Save()
-      Dim i_1, i_2, i_3 As Integer
-      i_1 = 1
-      i_2 = 2
-      i_3 = 3
       Dim i As Integer = 0
 		Dim aMapping(0) As Object
       Dim aMappings(0) As String
@@ -130,10 +126,10 @@ Friend Class Standard_Form
 		End If
       
 		' An empty box clears employeeNumber instead of writing an empty string.
-		If Len(Me.text_employeeNumber(CShort(0)).Text) = 0 Then
-			objParty.PutEx(i_1, "employeeNumber", vbNull)
+		If Len(Me.text_employeeNumber(0).Text) = 0 Then
+			objParty.PutEx(1, "employeeNumber", vbNull)
 		Else
-			objParty.employeeNumber = Me.text_employeeNumber(CShort(0)).Text
+			objParty.employeeNumber = Me.text_employeeNumber(0).Text
 		End If
       ' Copies the list into aMappings, which holds exactly Items.Count entries. With an empty list
       ' it keeps its single unused slot and is never read.
@@ -151,15 +147,15 @@ Friend Class Standard_Form
 		' PutEx control codes: 1 clears the attribute, 2 replaces all values, and 3 appends. The
 		' mapping list is rebuilt from scratch: clear, write the first entry with replace, then
 		' append the rest.
-		objParty.PutEx(i_1, "altSecurityIdentities", vbNull)
+		objParty.PutEx(1, "altSecurityIdentities", vbNull)
       bFirstWritten = False
       For i = 0 To listBox.Items.Count - 1
          aMapping(0) = aMappings(i)
          If Not bFirstWritten Then
             bFirstWritten = True
-			objParty.PutEx(i_2, "altSecurityIdentities", aMapping)
+			objParty.PutEx(2, "altSecurityIdentities", aMapping)
          Else
-			objParty.PutEx(i_3, "altSecurityIdentities", aMapping)
+			objParty.PutEx(3, "altSecurityIdentities", aMapping)
          End If
          ' Each value is committed on its own. The SetInfo after the loop still runs when the list
          ' is empty, so the clear and the employeeNumber change reach the directory.
@@ -234,7 +230,7 @@ Friend Class Standard_Form
       Dim sItemSplit() As String
       ' Wildcards on both sides match any certificate whose serialNumber contains the personal
       ' code.
-      cert_filter = "(&(serialNumber=*" & Me.text_employeeNumber(CShort(0)).Text & "*))"
+      cert_filter = "(&(serialNumber=*" & Me.text_employeeNumber(0).Text & "*))"
 		entry_no = 0
 		Dim retVal As Integer
 
@@ -305,7 +301,7 @@ Friend Class Standard_Form
                ListBoxItemAddCertString()
          End Select
       Else
-			MsgBox("Unable to bring certificate for this personal code: " & text_employeeNumber(CShort(0)).Text,  MsgBoxStyle.Critical)
+			MsgBox("Unable to bring certificate for this personal code: " & text_employeeNumber(0).Text,  MsgBoxStyle.Critical)
       End If
 
       ShowProgressBar2Block()
@@ -334,13 +330,7 @@ Friend Class Standard_Form
 
    Public Sub Register_DLL()
 
-      Dim app_ As String
-      Dim CMD_LINE As String
-
-      app_ = "regsvr32"
-      CMD_LINE = ""
-      CMD_LINE = " /s \\corp.example\sysvol\corp.example\scripts\CDoc.dll"
-      Process.Start(app_, CMD_LINE)
+      Process.Start("regsvr32", " /s \\corp.example\sysvol\corp.example\scripts\CDoc.dll")
 
    End Sub
 
@@ -581,7 +571,7 @@ Friend Class Standard_Form
       If AdTreeView1.SelectedNode.AdObjectType <> Cjwdev.ActiveDirectory.AdObjectTypes.Domain And _
          AdTreeView1.SelectedNode.AdObjectType <> Cjwdev.ActiveDirectory.AdObjectTypes.Container And _
          AdTreeView1.SelectedNode.AdObjectType <> Cjwdev.ActiveDirectory.AdObjectTypes.OrganizationalUnit Then
-         MsgBox("Please select from the following: " & Chr(13) & Chr(10) & " - AD Root" & Chr(13) & Chr(10) & " - Container" & Chr(13) & Chr(10) & " - Organizational Unit", MsgBoxStyle.Information, "Warning!")
+         MsgBox("Please select from the following: " & vbCrLf & " - AD Root" & vbCrLf & " - Container" & vbCrLf & " - Organizational Unit", MsgBoxStyle.Information, "Warning!")
       Else
          trd = New Threading.Thread(AddressOf Find_AD_Users)
          trd.IsBackground = True
@@ -622,7 +612,7 @@ Friend Class Standard_Form
       searchBase = "c=EE"
 
       Dim objParty As Object
-      objParty = GetObject(CStr(sDistName))
+      objParty = GetObject(sDistName)
 		If objParty.cn = "" Then
 			MsgBox("Object has been Moved, Renamed, Or Deleted", MsgBoxStyle.Exclamation, "FAILED TO BIND")
 			Me.Close()
@@ -682,8 +672,6 @@ Friend Class Standard_Form
             objParty.SetInfo()
             ' The counter rises only when the certificate file appeared.
             iCertsAddedNumber = iCertsAddedNumber + 1
-         Else
-
          End If
          RefreshCounters()
       End If
@@ -739,8 +727,6 @@ Friend Class Standard_Form
       If Asc(e.KeyChar) = 8 Then Exit Sub
       If InStr("0123456789.", Chr(Asc(e.KeyChar))) = 0 Then
          e.KeyChar = ""
-      Else
-
       End If
    End Sub
 
