@@ -1,4 +1,4 @@
-' J3 Get certificate and J6 Get all certificates.
+' Get certificate and Get all certificates.
 Public Class CertificateTests
     Private Const TestUserMapping As String = "X509:<I>C=EE,O=Test Certification Centre,CN=TEST ID-CARD CA<S>C=EE,O=ESTEID,OU=authentication,CN=""USER,TEST,47101010033"",SN=USER,G=TEST,SERIALNUMBER=47101010033"
 

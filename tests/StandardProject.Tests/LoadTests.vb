@@ -1,4 +1,4 @@
-' J1 load, J2 personal code entry and J5 the AD tree.
+' Loading a user, personal code entry and the AD tree.
 Public Class LoadTests
     Public Sub New()
         ResetDirectory()
@@ -15,7 +15,7 @@ Public Class LoadTests
         Assert.Equal(#12/30/2024#, Date.Parse(Value(output, "text_lastLogonTimestamp")))
         Assert.Equal(Date.FromFileTime(133750000000000000), Date.Parse(Value(output, "text_passwordLastChanged")))
         Assert.Equal("False", Value(output, "button_apply.Enabled"))
-        ' J5: the tree selects the domain root and stops the progress bar; the Light tab shows memo and frame.
+        ' The tree selects the domain root and stops the progress bar; the Light tab shows memo and frame.
         Assert.Equal("dc=corp,dc=example", Value(output, "SELECTED").ToLower())
         Assert.Equal("Blocks", Value(output, "ProgressBar1"))
         Assert.Equal("True", Value(output, "Button2_Bulk_Cert.Enabled"))

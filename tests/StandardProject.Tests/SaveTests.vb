@@ -1,4 +1,4 @@
-' J4: Apply, OK and Cancel.
+' Saving: Apply, OK and Cancel.
 Public Class SaveTests
     Public Sub New()
         ResetDirectory()
